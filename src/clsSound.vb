@@ -51,7 +51,7 @@ Public Class clsSound
 		' sNumber is ByRef, so the caller gets back the rewritten string.
 		sNumber = sTempNumber
 		
-		DoDial(sNumber)
+		DialNumber = DoDial(sNumber)
 		
 	End Function
 	
@@ -65,6 +65,7 @@ Public Class clsSound
 		Dim bDigit As Byte
 		Dim iDigitValue As Integer
 		
+		DoDial = True
 		For i = 1 To Len(sNumber)
 			sDigit = Mid(sNumber, i, 1)
 			bDigit = Asc(sDigit)
@@ -98,7 +99,7 @@ Public Class clsSound
 			
 			If iDigitValue <> -1 Then
 				' dial the digit
-				DialDigit(iDigitValue)
+				If Not DialDigit(iDigitValue) Then DoDial = False
 				' Wait between digits
 				System.Threading.Thread.Sleep(250)
 			End If
@@ -107,16 +108,17 @@ Public Class clsSound
 		
 	End Function
 	
-	Private Sub DialDigit(ByVal iDigit As Integer)
+	Private Function DialDigit(ByVal iDigit As Integer) As Boolean
 		
-		' #################### This sub dials the digit passed
+		' #################### This function dials the digit passed and returns whether it played
 		
 		Try
 			Play(smDigitWav(iDigit))
+			DialDigit = True
 		Catch
-			MsgBox(Err.Description & ":" & Err.Description, MsgBoxStyle.Critical)
+			MsgBox(Err.Number & ":" & Err.Description, MsgBoxStyle.Critical)
 		End Try
-	End Sub
+	End Function
 	
 	Public Sub New()
 		
