@@ -18,11 +18,7 @@ Public Class clsSound
 		Dim iReturn As Integer
 		Dim iReturn2 As Integer
 		
-		Dim Platform As String
-		
-		Platform = sPlatform
-		
-		Select Case Platform
+		Select Case sPlatform
 			Case "WinCE"
 				
 				' Flags 0 plays synchronously, so each tone finishes before the gap between digits
