@@ -16,7 +16,6 @@ Public Class clsSound
 		' #################### This Sub plays the selected .wav file
 		
 		Dim iReturn As Integer
-		Dim iReturn2 As Integer
 		
 		Select Case sPlatform
 			Case "WinCE"
@@ -27,7 +26,7 @@ Public Class clsSound
 				
 			Case Else
 				
-				iReturn2 = PlaySound(FileName, 0, 0)
+				iReturn = PlaySound(FileName, 0, 0)
 				
 		End Select
 	End Sub
